@@ -267,7 +267,7 @@ Public Class clsIDF4UDT
                                                                             objInst.Rotation = StrToDbl(EntitySectionText(m))
                                                                         Case "LAYER"
                                                                         Case "MNT_OFFSET"
-                                                                            objInst.Zpos = StrToDbl(EntitySectionText(m))
+                                                                            objInst.Zpos = StrToDbl(EntitySectionText(m)) * ConvFactor
                                                                         Case "VARIANT_USE"
                                                                         Case "VARIANTS"
                                                                         Case "FOOTPRINT"
@@ -502,7 +502,7 @@ Public Class clsIDF4UDT
                                                                     ' becomes 2 and 3.5 becomes 4.
                                                                     objPhysLayer.number = CInt(StrToDbl(EntitySectionText(m)))
                                                                 Case "THICKNESS"
-                                                                    objPhysLayer.height = StrToDbl(EntitySectionText(m))
+                                                                    objPhysLayer.height = StrToDbl(EntitySectionText(m)) * ConvFactor
                                                                 Case "MATERIAL"
                                                                     objPhysLayer.material = EntitySectionText(m)
                                                                 Case "PROPERTIES"
@@ -593,7 +593,11 @@ Public Class clsIDF4UDT
 
                                             For l = 0 To UBound(BoardSectionNames)
                                                 If BoardSectionNames(l).ToUpper = "PART_NUMBER" Then
-                                                    objComp.PartNumber = BoardSectionText(l)
+                                                    If SectionTextEntries(j).ToUpper = "BOARD_PART" Then
+                                                        objBoard.PartNumber = BoardSectionText(l)
+                                                    Else
+                                                        objComp.PartNumber = BoardSectionText(l)
+                                                    End If
                                                 End If
                                             Next
                                         Case "TH_MODEL"
@@ -1270,8 +1274,9 @@ Public Class clsIDF4UDT
             End If
         Catch ex As Exception
             AddError(clsImportError.enumCodes.BoardImportError, clsImportError.enumSeverity.Error, 0, "")
-            ' The model built so far is still returned, with its first board cleared.
-            objECADin.objECAD.Boards(0) = Nothing
+            ' The model built so far is still returned, with its first board cleared where one
+            ' exists.
+            If objECADin.objECAD.nBoards > 0 Then objECADin.objECAD.Boards(0) = Nothing
         Finally
             'Set all objects to nothing
             objExt = Nothing
@@ -1917,7 +1922,7 @@ nextInstance:
     End Function
 
     ''' <summary>
-    ''' Converts one value with the current culture after removing any "MM" text. Every failure,
+    ''' Converts one value with the current culture after removing any "MM" or "THOU" text. Every failure,
     ''' including Nothing input, gives 0.0 instead of an exception, so a bad number shows up as a
     ''' zero coordinate with no warning. Unit text in the value is removed, not applied: scaling
     ''' comes only from ConvFactor at the call site.
@@ -1929,7 +1934,7 @@ nextInstance:
                 StringIn = Replace(StringIn, "MM", "")
             End If
             If InStr(StringIn, "THOU") > 0 Then
-                StringIn = Replace(StringIn, "MM", "")
+                StringIn = Replace(StringIn, "THOU", "")
             End If
 
             ' Only the first separator is rewritten (start 1, count 1). With a "," culture, "12.5"
