@@ -687,7 +687,8 @@ Public Class clsIDF4UDT
                                                                         ' uses the layer of the last entity that had one.
                                                                         ' LAYER must come before OUTLINE, GEOMETRY or CURVE,
                                                                         ' because the layer index is read when each shape is
-                                                                        ' built.
+                                                                        ' built. With no such layer, the shape keeps index 0
+                                                                        ' and the entity is on no layer, but on the board.
                                                                         objLayer = objECADin.objECAD.GetLayerByName(EntitySectionText(m))
                                                                     Case "OUTLINE"
                                                                         GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
@@ -699,9 +700,9 @@ Public Class clsIDF4UDT
                                                                                     objExt.Identifier = cwLanguage.clsLanguage.langStr(956)
                                                                                     objExt.ExtrudeType = clsExtrusion.enmExtrudeType.Solid
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
                                                                                     ' The area is registered on its layer once for each
                                                                                     ' outline shape.
@@ -711,9 +712,9 @@ Public Class clsIDF4UDT
                                                                                     objExt.Identifier = "Filled Area"
                                                                                     objExt.ExtrudeType = clsExtrusion.enmExtrudeType.Solid
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingFilledArea(objFillArea)
                                                                                 Case Else
@@ -1070,9 +1071,9 @@ Public Class clsIDF4UDT
                                                                                 Case "CIRCLE"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Circle(objExt, KeepoutSectionText(n))
                                                                                     ' AddExistingPad is called once per geometry item,
                                                                                     ' so a pad with two shapes is passed to its layer
@@ -1082,41 +1083,41 @@ Public Class clsIDF4UDT
                                                                                 Case "POLYCURVE"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "POLYCURVE_AREA"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "POLYGON"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "POLYLINE"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "REF_ENTITY"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_RefEntity(objExt, KeepoutSectionText(n))
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                             End Select
@@ -1152,9 +1153,9 @@ Public Class clsIDF4UDT
                                                                                     ' Traces are open profiles.
                                                                                     objExt.ClosedProfile = False
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     ' The polyline flag is True so that WIDTH sets the
                                                                                     ' trace's line width.
                                                                                     Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
@@ -1163,9 +1164,9 @@ Public Class clsIDF4UDT
                                                                                     objExt = objTrace.Shape.AddExtrusion
                                                                                     objExt.ClosedProfile = False
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
-                                                                                    objExt.zMinLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
-                                                                                    objExt.zMaxLayer = objLayer.index
+                                                                                    If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingTrace(objTrace)
                                                                                 Case Else
@@ -1490,8 +1491,8 @@ nextInstance:
 
     ''' <summary>
     ''' Adds straight segments for a polygon or polyline. IsPolyline only decides whether WIDTH is
-    ''' used. Errors are swallowed: the extrusion keeps the segments added before the failure, and
-    ''' no warning is recorded.
+    ''' used. Errors end the shape: the extrusion keeps the segments added before the failure, and
+    ''' a POLYCURVE/POLYLINE warning is recorded.
     ''' </summary>
     Private Sub Process_Polygon_Or_Polyline(ByRef objECAD As clsUDTDEF, ByRef CurrentExtrude As clsExtrusion, ByVal IsPolyline As Boolean, ByVal SectionTextIn As String, ByVal GetExtents As Boolean)
         Dim CurrentLseg As clsLineSegment
@@ -1533,7 +1534,8 @@ nextInstance:
                         ' points therefore make n-1 segments, and a closed outline needs the file
                         ' to repeat its first point. Example: (0,0) (10,0) (10,10) (0,0) gives
                         ' three segments. An odd count of values makes the last pass read past the
-                        ' array after the segment was added, so that segment stays partly filled.
+                        ' array after the segment was added, so that segment stays partly filled
+                        ' and the shape warns.
                         For j As Integer = 0 To UBound(ExtPoints) - 2 Step 2
                             CurrentLseg = CurrentExtrude.AddLineSegment(0) 'Add segment with no angle as object polyline/polygon
                             CurrentLseg.IncludeAngle = 0
@@ -1557,6 +1559,7 @@ nextInstance:
             Next
             Exit Sub
         Catch ex As Exception
+            AddError(clsImportError.enumCodes.SpecificTextSection, clsImportError.enumSeverity.Warning, 0, "POLYCURVE/POLYLINE")
         Finally
             CurrentLseg = Nothing
         End Try

@@ -169,6 +169,14 @@ PARTS ( BOARD_PART ( PART_NAME (BRD) SHAPE ( EXTRUSION ( OUTLINE ( POLYGON ( XY_
         Assert.Equal(2, area.Shape.Extrusions(0).zMinLayer)
         Assert.Same(area, layers(2).FilledAreas(0))
         Assert.False(r.ErrorEncountered)
+
+        ' A LAYER that the stack does not hold, and the entities after it that name none, stay on
+        ' the board.
+        r = New IdfImport(IdfImport.BoardFile("PAD ( LAYER (INNER9) GEOMETRY ( CIRCLE ( RADIUS (0.5) ) ) )
+    FILLED_AREA ( OUTLINE ( POLYGON ( XY_PTS (5.0, 5.0, 30.0, 5.0, 30.0, 30.0, 5.0, 5.0) ) ) )
+    TRACE ( CURVE ( POLYLINE ( XY_PTS (0.0, 0.0, 1.0, 0.0) ) ) )"))
+        Assert.Empty(r.Messages())
+        Assert.Equal({1, 1, 1}, {r.Board.nPads, r.Board.nFilledAreas, r.Board.nTraces})
     End Sub
 
     <Fact>
