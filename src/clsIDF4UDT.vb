@@ -1667,7 +1667,6 @@ nextInstance:
         Dim SlashCount As Integer = 0
 
         Dim chartest As Char
-        Dim nTypeCode As Integer = 0
 
         Dim LCLSectionName() As String = Nothing
         Dim LCLSectionTexts() As String = Nothing
@@ -1680,7 +1679,6 @@ nextInstance:
         ' bracket inside a comment still changes the nesting depth.
         For counter As Integer = 0 To Len(TextIn) - 1
             chartest = TextIn(counter)
-            nTypeCode = chartest.GetHashCode
             If chartest = "/" Then
                 If SlashCount = 0 Then
                     SlashCount = 1
