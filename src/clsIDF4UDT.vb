@@ -1759,7 +1759,7 @@ nextInstance:
         ' callers compare with ToUpper.
         Dim NewString As String = ""
         Dim Charval As Char
-        Dim CommaFound As Boolean = False
+        Dim ValidCharFound As Boolean = False
 
         For i As Integer = 0 To Len(StringIn) - 1
             Charval = StringIn(i)
@@ -1770,11 +1770,11 @@ nextInstance:
                 ' Escape and ";" are dropped while they lead the name and kept once any other
                 ' character has been kept. Example: ";A;B" becomes "A;B".
                 Case 27, 59 'Keep escape and ';' only after the first valid character
-                    If CommaFound Then
+                    If ValidCharFound Then
                         NewString = NewString & Charval
                     End If
                 Case Else
-                    CommaFound = True
+                    ValidCharFound = True
                     NewString = NewString & Charval
             End Select
         Next
@@ -1811,13 +1811,13 @@ nextInstance:
             ' value, such as "1.5, 2.0" (pair 1 and 5), makes the list unformatted.
             If lclData.Contains(".") Then
                 Dim IsFormattedList As Boolean = True
-                Dim DecimalCount As Integer = lclData.IndexOf(".")
+                Dim DecimalPos As Integer = lclData.IndexOf(".")
 
-                If DecimalCount >= 1 Then
+                If DecimalPos >= 1 Then
                     Do
                         ' Takes the text before the dot from the start of what remains. The comma
                         ' trim below keeps only the part after the last comma.
-                        Dim lclXComponent As String = Left(lclData, DecimalCount)
+                        Dim lclXComponent As String = Left(lclData, DecimalPos)
 
                         ' Handle numeric x-component that may be x.,y. with missing x values (i.e. .,.)
                         If lclXComponent.Contains(",") Then
@@ -1827,15 +1827,15 @@ nextInstance:
 
                         ' A dot at the very end leaves nothing to compare, so the scan stops with
                         ' its verdict so far.
-                        If lclData.Length > DecimalCount + 1 Then
+                        If lclData.Length > DecimalPos + 1 Then
 
-                            Dim lcldYComponent As String = lclData.Substring(DecimalCount + 1)
+                            Dim lclYComponent As String = lclData.Substring(DecimalPos + 1)
 
-                            If lcldYComponent.Contains(",") Then
-                                lcldYComponent = Left(lcldYComponent, lcldYComponent.IndexOf(","))
+                            If lclYComponent.Contains(",") Then
+                                lclYComponent = Left(lclYComponent, lclYComponent.IndexOf(","))
                             End If
-                            lcldYComponent = lcldYComponent.Trim
-                            If lclXComponent <> "0" Or lcldYComponent <> "0" Then
+                            lclYComponent = lclYComponent.Trim
+                            If lclXComponent <> "0" Or lclYComponent <> "0" Then
                                 IsFormattedList = False
                                 Exit Do
                             End If
@@ -1845,14 +1845,14 @@ nextInstance:
                         ' Moves three characters past the dot and trims. For "0.0, 0.0" this
                         ' leaves "0.0" for the next pass. It assumes one character on each side of
                         ' the dot, which is all a "0.0" pair has.
-                        If lclData.Length > DecimalCount + 3 Then
-                            lclData = lclData.Substring(DecimalCount + 3)
+                        If lclData.Length > DecimalPos + 3 Then
+                            lclData = lclData.Substring(DecimalPos + 3)
                             lclData = lclData.Trim
-                            DecimalCount = lclData.IndexOf(".")
+                            DecimalPos = lclData.IndexOf(".")
                         Else
                             Exit Do
                         End If
-                    Loop While DecimalCount >= 1
+                    Loop While DecimalPos >= 1
                 End If
 
                 If IsFormattedList = True Then
@@ -1887,8 +1887,8 @@ nextInstance:
                         End If
                         Dim CorrectlyFormatted As Boolean = False
                         If thisWord.Contains(",") Then
-                            Dim CommaCount As Integer = thisWord.IndexOf(",")
-                            If thisWord.Length > CommaCount + 2 AndAlso thisWord.ElementAt(CommaCount + 2) = " " Then
+                            Dim CommaPos As Integer = thisWord.IndexOf(",")
+                            If thisWord.Length > CommaPos + 2 AndAlso thisWord.ElementAt(CommaPos + 2) = " " Then
                                 Dim lcltempArray As String() = thisWord.Split(New String() {","}, StringSplitOptions.None)
 
                                 For Each ThisWord2 As String In lcltempArray
