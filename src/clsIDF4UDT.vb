@@ -54,8 +54,8 @@ Public Class clsIDF4UDT
         Dim BoardSectionText() As String = Nothing
         Dim EntitySectionNames() As String = Nothing
         Dim EntitySectionText() As String = Nothing
-        Dim KeepoutSectionNames() As String = Nothing
-        Dim KeepoutSectionText() As String = Nothing
+        Dim FieldSectionNames() As String = Nothing
+        Dim FieldSectionText() As String = Nothing
         Dim ExtPoints() As Double
         Dim i As Integer
         Dim j As Integer
@@ -427,30 +427,30 @@ Public Class clsIDF4UDT
                                                                         objExt.zMin = StrToDbl(EntitySectionText(m)) * ConvFactor
                                                                     End If
                                                                 Case "OUTLINE"
-                                                                    GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                    GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                    For n = 0 To UBound(KeepoutSectionNames)
-                                                                        Select Case KeepoutSectionNames(n).ToUpper
+                                                                    For n = 0 To UBound(FieldSectionNames)
+                                                                        Select Case FieldSectionNames(n).ToUpper
                                                                             Case "POLYGON"
                                                                                 ' A board outline is appended to every board
                                                                                 ' extrusion, so all per-layer extrusions share one
                                                                                 ' profile.
                                                                                 If SectionTextEntries(j).ToUpper = "BOARD_PART" Then
                                                                                     For Counter As Integer = 0 To objECADin.objECAD.Boards(0).Shape.nExtrusions - 1
-                                                                                        Process_Polygon_Or_Polyline(objECADin.objECAD, objECADin.objECAD.Boards(0).Shape.Extrusions(Counter), False, KeepoutSectionText(n), True)
+                                                                                        Process_Polygon_Or_Polyline(objECADin.objECAD, objECADin.objECAD.Boards(0).Shape.Extrusions(Counter), False, FieldSectionText(n), True)
                                                                                     Next
                                                                                 Else
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                 End If
                                                                             ' CIRCLE outlines of part shapes are ignored.
                                                                             Case "CIRCLE"
                                                                             Case "POLYCURVE_AREA"
                                                                                 If SectionTextEntries(j).ToUpper = "BOARD_PART" Then
                                                                                     For Counter As Integer = 0 To objECADin.objECAD.Boards(0).Shape.nExtrusions - 1
-                                                                                        Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objECADin.objECAD.Boards(0).Shape.Extrusions(Counter), True, KeepoutSectionText(n), True)
+                                                                                        Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objECADin.objECAD.Boards(0).Shape.Extrusions(Counter), True, FieldSectionText(n), True)
                                                                                     Next
                                                                                 Else
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                 End If
                                                                             Case "REF_ENTITY"
                                                                         End Select
@@ -622,12 +622,12 @@ Public Class clsIDF4UDT
                                                                     Case "LOCK"
                                                                     Case "LEVEL"
                                                                     Case "ENTITIES"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "TEXT"
-                                                                                    Process_Text(objECADin.objECAD, KeepoutSectionText(n))
+                                                                                    Process_Text(objECADin.objECAD, FieldSectionText(n))
                                                                             End Select
                                                                         Next
                                                                     Case "PROPERTIES"
@@ -649,14 +649,14 @@ Public Class clsIDF4UDT
                                                                         CutoutsCount += 1
                                                                         objExt.Name = "Cutout " & CutoutsCount
                                                                         'Process the coordinate data for each object.
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "POLYGON"
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                 Case "POLYCURVE_AREA"
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                 Case Else
                                                                             End Select
                                                                         Next
@@ -691,10 +691,10 @@ Public Class clsIDF4UDT
                                                                         ' and the entity is on no layer, but on the board.
                                                                         objLayer = objECADin.objECAD.GetLayerByName(EntitySectionText(m))
                                                                     Case "OUTLINE"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "POLYGON"
                                                                                     objExt = objFillArea.Shape.AddExtrusion()
                                                                                     objExt.Identifier = cwLanguage.clsLanguage.langStr(956)
@@ -703,7 +703,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                     ' The area is registered on its layer once for each
                                                                                     ' outline shape.
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingFilledArea(objFillArea)
@@ -715,28 +715,28 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingFilledArea(objFillArea)
                                                                                 Case Else
                                                                                     AddError(clsImportError.enumCodes.SpecificTextSection, clsImportError.enumSeverity.Warning, 0, "FILLED_AREA")
                                                                             End Select
                                                                         Next
                                                                     Case "VOIDS"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "POLYGON"
                                                                                     ' Void shapes get no layer bounds.
                                                                                     objExt = objFillArea.Shape.AddExtrusion()
                                                                                     objExt.Identifier = "Filled Area Void"
                                                                                     objExt.ExtrudeType = clsExtrusion.enmExtrudeType.Void
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                 Case "POLYCURVE_AREA"
                                                                                     objExt = objFillArea.Shape.AddExtrusion()
                                                                                     objExt.Identifier = "Filled Area Void"
                                                                                     objExt.ExtrudeType = clsExtrusion.enmExtrudeType.Void
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                 Case Else
                                                                             End Select
                                                                         Next
@@ -786,18 +786,18 @@ Public Class clsIDF4UDT
                                                                     Case "OUTLINE"
                                                                         objExt = objHole.Shape.AddExtrusion()
                                                                         objExt.ExtrudeType = clsExtrusion.enmExtrudeType.Void
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "POLYGON"
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                 Case "CIRCLE"
-                                                                                    Process_Circle(objExt, KeepoutSectionText(n))
+                                                                                    Process_Circle(objExt, FieldSectionText(n))
                                                                                 Case "POLYCURVE_AREA"
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                 Case "REF_ENTITY"
-                                                                                    Process_RefEntity(objExt, KeepoutSectionText(n))
+                                                                                    Process_RefEntity(objExt, FieldSectionText(n))
                                                                             End Select
                                                                         Next
                                                                         ' In VB a Nothing string compares equal to "", so an
@@ -829,12 +829,12 @@ Public Class clsIDF4UDT
                                                                         objHole.Shape.Rotation = StrToDbl(EntitySectionText(m))
                                                                     Case "SPAN"
                                                                     Case "PROPERTIES"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "CUSTOM_NAME"
-                                                                                    objHole.customName = KeepoutSectionText(n)
+                                                                                    objHole.customName = FieldSectionText(n)
                                                                             End Select
                                                                         Next
                                                                 End Select
@@ -872,29 +872,29 @@ Public Class clsIDF4UDT
                                                                         objKeepout.AddInstance()
                                                                     Case "LAYERS"
                                                                     Case "OUTLINE"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "CIRCLE"
                                                                                     objExt = objKeepout.Shape.AddExtrusion()
-                                                                                    Process_Circle(objExt, KeepoutSectionText(n))
+                                                                                    Process_Circle(objExt, FieldSectionText(n))
                                                                                 Case "POLYCURVE_AREA"
                                                                                     objExt = objKeepout.Shape.AddExtrusion()
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                 Case "POLYGON"
                                                                                     objExt = objKeepout.Shape.AddExtrusion()
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                 Case Else
                                                                                     AddError(clsImportError.enumCodes.SpecificTextSection, clsImportError.enumSeverity.Warning, 0, "KEEPIN")
                                                                             End Select
                                                                         Next
                                                                     Case "VOIDS"
                                                                     Case "PROPERTIES"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "KI_COMP_GROUP"
                                                                                 Case "KI_COMP_HEIGHT"
                                                                                     ' The height goes to objExt, the last extrusion
@@ -903,7 +903,7 @@ Public Class clsIDF4UDT
                                                                                     ' Before any outline, objExt is whatever extrusion
                                                                                     ' was built earlier in the import.
                                                                                     objExt.zMin = 0
-                                                                                    objExt.zMax = StrToDbl(KeepoutSectionText(n)) * ConvFactor
+                                                                                    objExt.zMax = StrToDbl(FieldSectionText(n)) * ConvFactor
                                                                                 Case "KI_COMP_ROT"
                                                                             End Select
                                                                         Next
@@ -982,34 +982,34 @@ Public Class clsIDF4UDT
                                                                         End Select
                                                                     Case "LAYERS"
                                                                     Case "OUTLINE"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "CIRCLE"
                                                                                     objExt = objKeepout.Shape.AddExtrusion()
-                                                                                    Process_Circle(objExt, KeepoutSectionText(n))
+                                                                                    Process_Circle(objExt, FieldSectionText(n))
                                                                                 Case "POLYCURVE_AREA"
                                                                                     objExt = objKeepout.Shape.AddExtrusion()
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                 Case "POLYGON"
                                                                                     objExt = objKeepout.Shape.AddExtrusion()
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                 Case Else
                                                                                     AddError(clsImportError.enumCodes.SpecificTextSection, clsImportError.enumSeverity.Warning, 0, "KEEPIN")
                                                                             End Select
                                                                         Next
                                                                     Case "VOIDS"
                                                                     Case "PROPERTIES"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "KO_COMP_HEIGHT"
                                                                                     ' Same rule as KI_COMP_HEIGHT: the height lands on
                                                                                     ' the last extrusion built.
                                                                                     objExt.zMin = 0
-                                                                                    objExt.zMax = StrToDbl(KeepoutSectionText(n)) * ConvFactor
+                                                                                    objExt.zMax = StrToDbl(FieldSectionText(n)) * ConvFactor
                                                                             End Select
                                                                         Next
                                                                 End Select
@@ -1064,17 +1064,17 @@ Public Class clsIDF4UDT
                                                                         ' come before GEOMETRY.
                                                                         objLayer = objECADin.objECAD.GetLayerByName(EntitySectionText(m))
                                                                     Case "GEOMETRY"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "CIRCLE"
                                                                                     objExt = objPad.Shape.AddExtrusion
                                                                                     objExt.zMinDef = clsExtrusion.enmZdefinition.LayerBottom
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Circle(objExt, KeepoutSectionText(n))
+                                                                                    Process_Circle(objExt, FieldSectionText(n))
                                                                                     ' AddExistingPad is called once per geometry item,
                                                                                     ' so a pad with two shapes is passed to its layer
                                                                                     ' twice.
@@ -1086,7 +1086,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "POLYCURVE_AREA"
                                                                                     objExt = objPad.Shape.AddExtrusion
@@ -1094,7 +1094,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "POLYGON"
                                                                                     objExt = objPad.Shape.AddExtrusion
@@ -1102,7 +1102,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "POLYLINE"
                                                                                     objExt = objPad.Shape.AddExtrusion
@@ -1110,7 +1110,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                                 Case "REF_ENTITY"
                                                                                     objExt = objPad.Shape.AddExtrusion
@@ -1118,7 +1118,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_RefEntity(objExt, KeepoutSectionText(n))
+                                                                                    Process_RefEntity(objExt, FieldSectionText(n))
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingPad(objPad)
                                                                             End Select
                                                                         Next
@@ -1144,10 +1144,10 @@ Public Class clsIDF4UDT
                                                                         ' Same layer rule: LAYER must come before CURVE.
                                                                         objLayer = objECADin.objECAD.GetLayerByName(EntitySectionText(m))
                                                                     Case "CURVE"
-                                                                        GetSectionText(EntitySectionText(m), KeepoutSectionNames, KeepoutSectionText)
+                                                                        GetSectionText(EntitySectionText(m), FieldSectionNames, FieldSectionText)
 
-                                                                        For n = 0 To UBound(KeepoutSectionNames)
-                                                                            Select Case KeepoutSectionNames(n).ToUpper
+                                                                        For n = 0 To UBound(FieldSectionNames)
+                                                                            Select Case FieldSectionNames(n).ToUpper
                                                                                 Case "POLYLINE"
                                                                                     objExt = objTrace.Shape.AddExtrusion
                                                                                     ' Traces are open profiles.
@@ -1158,7 +1158,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
                                                                                     ' The polyline flag is True so that WIDTH sets the
                                                                                     ' trace's line width.
-                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, True, KeepoutSectionText(n), False)
+                                                                                    Process_Polygon_Or_Polyline(objECADin.objECAD, objExt, True, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingTrace(objTrace)
                                                                                 Case "POLYCURVE"
                                                                                     objExt = objTrace.Shape.AddExtrusion
@@ -1167,7 +1167,7 @@ Public Class clsIDF4UDT
                                                                                     If objLayer IsNot Nothing Then objExt.zMinLayer = objLayer.index
                                                                                     objExt.zMaxDef = clsExtrusion.enmZdefinition.LayerTop
                                                                                     If objLayer IsNot Nothing Then objExt.zMaxLayer = objLayer.index
-                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, False, KeepoutSectionText(n), False)
+                                                                                    Process_Polycurve_Or_PolycurveArea(objECADin.objECAD, objExt, False, FieldSectionText(n), False)
                                                                                     If objLayer IsNot Nothing Then objLayer.AddExistingTrace(objTrace)
                                                                                 Case Else
                                                                             End Select
