@@ -1716,7 +1716,7 @@ nextInstance:
                 ReDim Preserve LCLSectionTexts(nSectionsFound)
                 ' Every body loses its double quotes here, at every level, so values read by the
                 ' callers never contain quote characters.
-                LCLSectionTexts(nSectionsFound) = TempString.Replace(Chr(&H22), "") ' remove double apostrophe marks
+                LCLSectionTexts(nSectionsFound) = TempString.Replace(ControlChars.Quote, "") ' remove double apostrophe marks
                 LCLSectionName(nSectionsFound) = RemoveInvalidChars(TempSectName)
                 nSectionsFound += 1
                 TempSectName = ""
@@ -1778,7 +1778,7 @@ nextInstance:
                     NewString = NewString & Charval
             End Select
         Next
-        NewString = NewString.Replace(Chr(&H22), "") 'Remove Double Apostrophe Characters
+        NewString = NewString.Replace(ControlChars.Quote, "") 'Remove Double Apostrophe Characters
         RemoveInvalidChars = NewString
     End Function
 
@@ -2004,8 +2004,7 @@ nextInstance:
     'Remove double quotes so that names do not cause import failures
     Private Function RemoveInvalidNameChars(ByVal StringIn As String) As String
         ' Only double quotes are removed; spaces and all other characters stay in names.
-        Dim SubStringIn As String = Replace(StringIn, Chr(&H22), "") 'Remove Double Apostrophe Characters
-        Return SubStringIn
+        Return Replace(StringIn, ControlChars.Quote, "") 'Remove Double Apostrophe Characters
     End Function
 
 
